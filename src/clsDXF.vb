@@ -40,9 +40,9 @@ Public Class clsDXF
             ' entities. Every writer emits group-code lines and value lines alternately, so
             ' each call must write an even number of lines.
             SchrijfSectionHeaderStart()
+            SchrijfSectionHeaderEind()
             SchrijfSectionLayers()
             SchrijfSectionBlocks()
-            SchrijfSectionHeaderEind()
             SchrijfSectionEntities()
             SW.Close()
         Catch Fout As Exception
@@ -73,8 +73,6 @@ slot:
         SW.WriteLine("0")
         SW.WriteLine("20")
         SW.WriteLine("0")
-        SW.WriteLine("0")
-        SW.WriteLine("ENDSEC")
     End Sub
     Private Sub SchrijfSectionHeaderEind()
         SW.WriteLine("0")
