@@ -568,8 +568,8 @@ Public Class clsObjecten
         Me._Blocks.Clear()
     End Sub
     ''' <summary>
-    ''' Any object can be stored, but only clsLijn, clsCirkel, clsTekst and clsSolid are written
-    ''' inside the block.
+    ''' Any object can be stored, but only clsLijn, clsCirkel, clsTekst, clsSolid and clsHatch are
+    ''' written inside the block.
     ''' </summary>
     Public Sub VoegObjectenAanBlockToe(ByVal Bloknaam As String, ByVal myObject As Object)
         Dim a As New myBlock
@@ -628,7 +628,7 @@ Public Class clsObjecten
             If myOBJECT.myNaam = myBlock.Naam Then
                 ' GetType needs a non-Nothing object, so a Nothing passed to
                 ' VoegObjectenAanBlockToe throws here. The Is comparison matches exact types only.
-                ' Subclasses, clsHatch, clsInsert and any other type are skipped without output.
+                ' Subclasses, clsInsert and any other type are skipped without output.
                 Dim TypeName As Type = myOBJECT.myObject.GetType()
                 If (TypeName Is GetType(clsLijn)) Then
                     Me.VerwerkLijn(SW, DirectCast(myOBJECT.myObject, clsLijn))
@@ -638,6 +638,8 @@ Public Class clsObjecten
                     Me.VerwerkTekst(SW, DirectCast(myOBJECT.myObject, clsTekst))
                 ElseIf (TypeName Is GetType(clsSolid)) Then
                     Me.VerwerkSolid(SW, DirectCast(myOBJECT.myObject, clsSolid))
+                ElseIf (TypeName Is GetType(clsHatch)) Then
+                    Me.VerwerkHatch(SW, DirectCast(myOBJECT.myObject, clsHatch))
                 End If
             End If
         Next

@@ -75,7 +75,7 @@ Public Class DxfTests
     End Sub
 
     <Fact>
-    Public Sub Blok_HoudtLijnCirkelTekstEnSolidMaarGeenHatch()
+    Public Sub Blok_HoudtLijnCirkelTekstSolidEnHatch()
         Dim DXF As New clsDXF
         DXF.VoegBlockToe("B")
         DXF.VoegLijnToeAanBlok("L", 0, 0, 1, 1, 7, "B")
@@ -87,7 +87,7 @@ Public Class DxfTests
         DXF.Schrijfweg(Pad)
 
         Dim Blokken = Sectie(Pad, "BLOCKS")
-        Assert.Equal({"BLOCK", "LINE", "CIRCLE", "TEXT", "SOLID", "ENDBLK"}, Soorten(Blokken))
+        Assert.Equal({"BLOCK", "LINE", "CIRCLE", "TEXT", "SOLID"}.Concat(Enumerable.Repeat("TRACE", 16)).Concat({"ENDBLK"}), Soorten(Blokken))
         Assert.Equal("B", Blokken(0)("2"))
         Assert.Equal("In blok", Blokken(3)("1"))
         Assert.Empty(Sectie(Pad, "ENTITIES"))
