@@ -168,10 +168,10 @@ Public Class clsObjecten
         SW.WriteLine("21") : SW.WriteLine(mySolid.Y2.ToString.Replace(myDecimal, "."))
         SW.WriteLine("12") : SW.WriteLine(mySolid.X3.ToString.Replace(myDecimal, "."))
         SW.WriteLine("22") : SW.WriteLine(mySolid.Y3.ToString.Replace(myDecimal, "."))
-        ' A zero X4 makes the fourth corner repeat the third, so the record describes a triangle.
-        ' Y4 is replaced along with X4 whatever its own value. The replacement is written back
-        ' into the passed clsSolid, so a real fourth corner at X = 0 is also collapsed.
-        If (mySolid.X4 = 0 Or mySolid.X4 = 0) Then mySolid.X4 = mySolid.X3 : mySolid.Y4 = mySolid.Y3
+        ' A fourth corner left at 0,0 repeats the third, so the record describes a triangle. A
+        ' real fourth corner at X = 0 with another Y is kept. The replacement is written back
+        ' into the passed clsSolid.
+        If (mySolid.X4 = 0 And mySolid.Y4 = 0) Then mySolid.X4 = mySolid.X3 : mySolid.Y4 = mySolid.Y3
         SW.WriteLine("13") : SW.WriteLine(mySolid.X4.ToString.Replace(myDecimal, "."))
         SW.WriteLine("23") : SW.WriteLine(mySolid.Y4.ToString.Replace(myDecimal, "."))
         SW.WriteLine("62") : SW.WriteLine(mySolid.Kleur)

@@ -33,6 +33,7 @@ Public Class DxfTests
         Dim DXF As New clsDXF
         DXF.VoegHatchToe("H", 0, 0, 10, 1, 5)
         DXF.VoegSolidToe("S", 0, 0, 4, 0, 4, 3, 0, 9, 2)
+        DXF.VoegSolidToe("S", 0, 0, 4, 0, 4, 3, 0, 0, 2)
         DXF.VoegTekstToe("T", "Hallo", 1, 2, 2.5, 30, clsGlobal.HorizontalJustification.right, clsGlobal.VerticalJustification.top, 3)
         DXF.VoegCirkelToe("C", 5, 6, 10, 4)
         DXF.VoegLijnToe("L", 1, 2, 3, 4, 7)
@@ -40,14 +41,16 @@ Public Class DxfTests
         DXF.Schrijfweg(Pad)
 
         Dim Entiteiten = Sectie(Pad, "ENTITIES")
-        Assert.Equal({"LINE", "CIRCLE", "TEXT", "SOLID"}, Soorten(Entiteiten).Take(4))
+        Assert.Equal({"LINE", "CIRCLE", "TEXT", "SOLID", "SOLID"}, Soorten(Entiteiten).Take(5))
         Assert.Equal(16, Soorten(Entiteiten).Count(Function(s) s = "TRACE"))
         Dim Lijn = Entiteiten(0), Cirkel = Entiteiten(1), Tekst = Entiteiten(2), Solid = Entiteiten(3)
         Assert.Equal({"L", "1", "2", "3", "4", "7"}, {Lijn("8"), Lijn("10"), Lijn("20"), Lijn("11"), Lijn("21"), Lijn("62")})
         Assert.Equal({"C", "5", "6", "5", "4"}, {Cirkel("8"), Cirkel("10"), Cirkel("20"), Cirkel("40"), Cirkel("62")})
         Assert.Equal({"Hallo", "T", "1", "2", "2.5", "30", "2", "3", "3"},
                      {Tekst("1"), Tekst("8"), Tekst("10"), Tekst("20"), Tekst("40"), Tekst("50"), Tekst("72"), Tekst("73"), Tekst("62")})
-        Assert.Equal({"4", "3", "4", "3", "2"}, {Solid("12"), Solid("22"), Solid("13"), Solid("23"), Solid("62")})
+        ' A real fourth corner at X = 0 is kept; one left at 0,0 repeats the third.
+        Assert.Equal({"4", "3", "0", "9", "2"}, {Solid("12"), Solid("22"), Solid("13"), Solid("23"), Solid("62")})
+        Assert.Equal({"4", "3"}, {Entiteiten(4)("13"), Entiteiten(4)("23")})
     End Sub
 
     <Fact>
