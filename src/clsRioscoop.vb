@@ -488,10 +488,10 @@ Public Class clsRioscoop
 
             If Put.Naam <> "" Then
                 ' The name goes on a layer suffixed with its quadrant, for example "<NaamLaag>_2".
-                ' It shares the ground-level anchor and is shifted right by 1.25 times
-                ' MaaiveldHoogte, which is 2.5 for a height of 2.
+                ' It shares the ground-level anchor's X and sits one line above it, 1.25 times
+                ' MaaiveldHoogte higher, which is 2.5 for a height of 2.
                 RD.VoegTekstToe(Put.NaamLaag & "_" & PutKwadrant, Put.Naam,
-                                IdxX + (Put.MaaiveldHoogte * 1.25), IdxY,
+                                IdxX, IdxY + (Put.MaaiveldHoogte * 1.25),
                                 Put.NaamHoogte, 0,
                                 TxtPositieX, TxtPositieY, Put.NaamKleur)
             End If

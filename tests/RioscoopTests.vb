@@ -54,7 +54,8 @@ Public Class RioscoopTests
             Assert.Equal({"100.5", "20.25"}, {Cirkel("10"), Cirkel("20")})
             Dim Maaiveld = TekstOp(Entiteiten, "Maaiveld")
             Assert.Equal({"104.5", "24.25"}, {Maaiveld("10"), Maaiveld("20")})
-            Assert.Equal("106.375", TekstOp(Entiteiten, "Putnaam_1")("10"))
+            Dim Naam = TekstOp(Entiteiten, "Putnaam_1")
+            Assert.Equal({"104.5", "26.125"}, {Naam("10"), Naam("20")})
             Dim Insert = Entiteiten.Single(Function(r) r("0") = "INSERT")
             Assert.Equal({"12.5", "-3.75"}, {Insert("10"), Insert("20")})
         Finally
@@ -122,7 +123,8 @@ Public Class RioscoopTests
         Dim Entiteiten = Teken(Rioscoop)
 
         Dim Label = TekstOp(Entiteiten, "Putnaam_1")
-        Assert.Equal({"M", "5.875", "4"}, {Label("1"), Label("10"), Label("20")})
+        ' The name stands one line (1.25 x 1.5) above the ground-level text at 4, 4, not beside it.
+        Assert.Equal({"M", "4", "5.875"}, {Label("1"), Label("10"), Label("20")})
     End Sub
 
     <Fact>
