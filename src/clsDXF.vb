@@ -47,6 +47,11 @@ Public Class clsDXF
             SW.Close()
         Catch Fout As Exception
             TekstUitvoer = Fout.Message
+            ' Releases the file; an error while closing it keeps the first message.
+            Try
+                If SW IsNot Nothing Then SW.Close()
+            Catch
+            End Try
             GoTo slot
         End Try
         Return ""
