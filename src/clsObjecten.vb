@@ -529,7 +529,7 @@ Public Class clsObjecten
                 SW.WriteLine("2") : SW.WriteLine(a.myNaam)
                 SW.WriteLine("70") : SW.WriteLine("8")
                 SW.WriteLine(72) : SW.WriteLine(a.HorizontaleUitlijning)
-                SW.WriteLine(73) : SW.WriteLine(a.VerticaleUitlijning)
+                SW.WriteLine(74) : SW.WriteLine(a.VerticaleUitlijning)
                 Teller += 1
             End If
         Next

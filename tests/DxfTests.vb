@@ -101,7 +101,7 @@ Public Class DxfTests
         Dim DXF As New clsDXF
         DXF.VoegBlockToe("B")
         DXF.VoegBlockAttributeToe("B", "eerste", "A", 2, 1, 1, 0, clsGlobal.HorizontalJustification.left, clsGlobal.VerticalJustification.baseline, 7)
-        DXF.VoegBlockAttributeToe("B", "tweede", "A", 2, -3, 1, 0, clsGlobal.HorizontalJustification.left, clsGlobal.VerticalJustification.baseline, 7)
+        DXF.VoegBlockAttributeToe("B", "tweede", "A", 2, -3, 1, 0, clsGlobal.HorizontalJustification.right, clsGlobal.VerticalJustification.top, 7)
         DXF.VoegInsertToe("I", "B", 100, 50, New String() {"een", "twee"})
         Dim Pad = NieuwPad()
         DXF.Schrijfweg(Pad)
@@ -111,6 +111,8 @@ Public Class DxfTests
         Assert.Equal({"B", "100", "50"}, {Entiteiten(0)("2"), Entiteiten(0)("10"), Entiteiten(0)("20")})
         Assert.Equal({"een", "eerste", "102", "51"}, {Entiteiten(1)("1"), Entiteiten(1)("2"), Entiteiten(1)("10"), Entiteiten(1)("20")})
         Assert.Equal({"twee", "tweede", "102", "47"}, {Entiteiten(2)("1"), Entiteiten(2)("2"), Entiteiten(2)("10"), Entiteiten(2)("20")})
+        ' An ATTRIB takes its vertical justification under group 74; 73 would be its field length.
+        Assert.Equal({"2", "3"}, {Entiteiten(2)("72"), Entiteiten(2)("74")})
     End Sub
 
 End Class
