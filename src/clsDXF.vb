@@ -1,10 +1,10 @@
 Imports System.IO
 
 ''' <summary>
-''' The three GUIDs here must stay equal to the constants below. Changing either breaks COM
-''' clients registered against the old identifiers.
+''' The ComClass attribute takes its three GUIDs from the constants below. Changing them breaks
+''' COM clients registered against the old identifiers.
 ''' </summary>
-<ComClass("3e967d1b-f51e-42fa-bc03-b62f987eaa5a", "c1411bce-a0c8-43ef-bbd8-89750e6e00e3", "b56ef546-54ff-4ba0-873f-22bddc3cb355")>
+<ComClass(clsDXF.ClassId, clsDXF.InterfaceId, clsDXF.EventsId)>
 Public Class clsDXF
     Inherits clsGlobal
 
