@@ -31,7 +31,6 @@ Public Class clsDXF
     ''' same as success.
     ''' </summary>
     Public Function Schrijfweg(Bestandsnaam As String) As String
-        Dim TekstUitvoer As String
         If Bestandsnaam = "" Then Return ""
         Try
             ' Creates the file, or overwrites it if it already exists.
@@ -46,17 +45,14 @@ Public Class clsDXF
             SchrijfSectionEntities()
             SW.Close()
         Catch Fout As Exception
-            TekstUitvoer = Fout.Message
             ' Releases the file; an error while closing it keeps the first message.
             Try
                 If SW IsNot Nothing Then SW.Close()
             Catch
             End Try
-            GoTo slot
+            Return Fout.Message
         End Try
         Return ""
-slot:
-        Return TekstUitvoer
     End Function
 
     Private Sub SchrijfSectionHeaderStart()
