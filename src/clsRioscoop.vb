@@ -66,7 +66,7 @@ Public Class clsRioscoop
         ' Diameter is an Integer, so the Double is rounded with halves going to even: 1.5 becomes
         ' 2 and 2.5 becomes 2.
         Put.Diameter = SafeDecimal(Parts(4))
-        Put.Type = Val(Parts(5).ToString())
+        Put.Type = Val(Parts(5))
         Put.Naam = Parts(6)
         ' NaamKleur is an Integer, so text that is not numeric throws InvalidCastException here.
         ' The other colour fields assigned directly from Parts behave the same way.
@@ -147,8 +147,8 @@ Public Class clsRioscoop
         Streng.Put1 = Parts(24)
         Streng.Put2 = Parts(25)
 
-        Dim Lengte As Double = Math.Abs(Math.Sqrt(Math.Pow(Math.Abs(Val(Streng.X1) - Val(Streng.X2)), 2) +
-            Math.Pow(Math.Abs(Val(Streng.Y1) - Val(Streng.Y2)), 2)))
+        Dim Lengte As Double = Math.Abs(Math.Sqrt(Math.Pow(Math.Abs(Streng.X1 - Streng.X2), 2) +
+            Math.Pow(Math.Abs(Streng.Y1 - Streng.Y2), 2)))
         ' LengteStreng is a Double, so the "#0" text is read back as a whole number: 49.6 is
         ' stored as 50. The length tests below use this rounded value.
         Streng.LengteStreng = Format(Lengte, "#0")
@@ -190,16 +190,16 @@ Public Class clsRioscoop
                 ' and 4. From (0,0) to (10,10) it is atan(1) = 45°. A vertical pipe divides by
                 ' zero, which gives Infinity and a rotation of ±90°.
                 Streng.Rotatie = Math.Atan( _
-                Math.Abs((Val(Streng.Y2) - Val(Streng.Y1)) / (Val(Streng.X2) - Val(Streng.X1))))
-                Streng.Rotatie = Val(Streng.Rotatie) / Math.PI * 180
+                Math.Abs((Streng.Y2 - Streng.Y1) / (Streng.X2 - Streng.X1)))
+                Streng.Rotatie = Streng.Rotatie / Math.PI * 180
                 ' Since sin(90 - r) equals cos r, ExtraXBoven and ExtraYBoven form a 1.5-unit step
                 ' along the pipe, and ExtraXOnder and ExtraYOnder form a step of a quarter
                 ' OnderLijnHoogte across it. At 45° with OnderLijnHoogte 2 these are about 1.06
                 ' and 0.35 on each axis. The other quadrants use the same formulas.
-                Streng.ExtraYBoven = Math.Abs(Math.Sin((Val(Streng.Rotatie) * Math.PI / 180)) * 1.5)
-                Streng.ExtraXBoven = Math.Abs(Math.Sin(((90 - Val(Streng.Rotatie)) * Math.PI / 180)) * 1.5)
-                Streng.ExtraXOnder = Math.Abs(Math.Sin((Val(Streng.Rotatie) * Math.PI / 180)) * 0.25 * Streng.OnderLijnHoogte)
-                Streng.ExtraYOnder = Math.Abs(Math.Sin(((90 - Val(Streng.Rotatie)) * Math.PI / 180)) * (0.25 * Streng.OnderLijnHoogte))
+                Streng.ExtraYBoven = Math.Abs(Math.Sin((Streng.Rotatie * Math.PI / 180)) * 1.5)
+                Streng.ExtraXBoven = Math.Abs(Math.Sin(((90 - Streng.Rotatie) * Math.PI / 180)) * 1.5)
+                Streng.ExtraXOnder = Math.Abs(Math.Sin((Streng.Rotatie * Math.PI / 180)) * 0.25 * Streng.OnderLijnHoogte)
+                Streng.ExtraYOnder = Math.Abs(Math.Sin(((90 - Streng.Rotatie) * Math.PI / 180)) * (0.25 * Streng.OnderLijnHoogte))
                 ' The start manhole records the pipe's quadrant and the end manhole the opposite
                 ' one (1 with 3, 2 with 4), as "<name>_<quadrant>". The manhole labels later skip
                 ' these sides.
@@ -207,32 +207,32 @@ Public Class clsRioscoop
                 PutKwadranten.Add(Streng.Put2 & "_3")
             Case 2
                 Streng.Rotatie = -1 * Math.Atan( _
-                Math.Abs((Val(Streng.Y2) - Val(Streng.Y1)) / (Val(Streng.X1) - Val(Streng.X2))))
-                Streng.Rotatie = Val(Streng.Rotatie) / Math.PI * 180
-                Streng.ExtraYBoven = Math.Abs(Math.Sin((Val(Streng.Rotatie) * Math.PI / 180)) * 1.5)
-                Streng.ExtraXBoven = Math.Abs(Math.Sin(((90 - Val(Streng.Rotatie)) * Math.PI / 180)) * 1.5)
-                Streng.ExtraXOnder = Math.Abs(Math.Sin((Val(Streng.Rotatie) * Math.PI / 180)) * 0.25 * Streng.OnderLijnHoogte)
-                Streng.ExtraYOnder = Math.Abs(Math.Sin(((90 - Val(Streng.Rotatie)) * Math.PI / 180)) * (0.25 * Streng.OnderLijnHoogte))
+                Math.Abs((Streng.Y2 - Streng.Y1) / (Streng.X1 - Streng.X2)))
+                Streng.Rotatie = Streng.Rotatie / Math.PI * 180
+                Streng.ExtraYBoven = Math.Abs(Math.Sin((Streng.Rotatie * Math.PI / 180)) * 1.5)
+                Streng.ExtraXBoven = Math.Abs(Math.Sin(((90 - Streng.Rotatie) * Math.PI / 180)) * 1.5)
+                Streng.ExtraXOnder = Math.Abs(Math.Sin((Streng.Rotatie * Math.PI / 180)) * 0.25 * Streng.OnderLijnHoogte)
+                Streng.ExtraYOnder = Math.Abs(Math.Sin(((90 - Streng.Rotatie) * Math.PI / 180)) * (0.25 * Streng.OnderLijnHoogte))
                 PutKwadranten.Add(Streng.Put1 & "_2")
                 PutKwadranten.Add(Streng.Put2 & "_4")
             Case 3
                 Streng.Rotatie = Math.Atan( _
-                Math.Abs((Val(Streng.Y1) - Val(Streng.Y2)) / (Val(Streng.X1) - Val(Streng.X2))))
-                Streng.Rotatie = Val(Streng.Rotatie) / Math.PI * 180
-                Streng.ExtraYBoven = Math.Abs(Math.Sin((Val(Streng.Rotatie) * Math.PI / 180)) * 1.5)
-                Streng.ExtraXBoven = Math.Abs(Math.Sin(((90 - Val(Streng.Rotatie)) * Math.PI / 180)) * 1.5)
-                Streng.ExtraXOnder = Math.Abs(Math.Sin((Val(Streng.Rotatie) * Math.PI / 180)) * 0.25 * Streng.OnderLijnHoogte)
-                Streng.ExtraYOnder = Math.Abs(Math.Sin(((90 - Val(Streng.Rotatie)) * Math.PI / 180)) * (0.25 * Streng.OnderLijnHoogte))
+                Math.Abs((Streng.Y1 - Streng.Y2) / (Streng.X1 - Streng.X2)))
+                Streng.Rotatie = Streng.Rotatie / Math.PI * 180
+                Streng.ExtraYBoven = Math.Abs(Math.Sin((Streng.Rotatie * Math.PI / 180)) * 1.5)
+                Streng.ExtraXBoven = Math.Abs(Math.Sin(((90 - Streng.Rotatie) * Math.PI / 180)) * 1.5)
+                Streng.ExtraXOnder = Math.Abs(Math.Sin((Streng.Rotatie * Math.PI / 180)) * 0.25 * Streng.OnderLijnHoogte)
+                Streng.ExtraYOnder = Math.Abs(Math.Sin(((90 - Streng.Rotatie) * Math.PI / 180)) * (0.25 * Streng.OnderLijnHoogte))
                 PutKwadranten.Add(Streng.Put1 & "_3")
                 PutKwadranten.Add(Streng.Put2 & "_1")
             Case 4
                 Streng.Rotatie = -1 * Math.Atan( _
-                Math.Abs((Val(Streng.Y1) - Val(Streng.Y2)) / (Val(Streng.X2) - Val(Streng.X1))))
-                Streng.Rotatie = Val(Streng.Rotatie) / Math.PI * 180
-                Streng.ExtraYBoven = Math.Abs(Math.Sin((Val(Streng.Rotatie) * Math.PI / 180)) * 1.5)
-                Streng.ExtraXBoven = Math.Abs(Math.Sin(((90 - Val(Streng.Rotatie)) * Math.PI / 180)) * 1.5)
-                Streng.ExtraXOnder = Math.Abs(Math.Sin((Val(Streng.Rotatie) * Math.PI / 180)) * 0.25 * Streng.OnderLijnHoogte)
-                Streng.ExtraYOnder = Math.Abs(Math.Sin(((90 - Val(Streng.Rotatie)) * Math.PI / 180)) * (0.25 * Streng.OnderLijnHoogte))
+                Math.Abs((Streng.Y1 - Streng.Y2) / (Streng.X2 - Streng.X1)))
+                Streng.Rotatie = Streng.Rotatie / Math.PI * 180
+                Streng.ExtraYBoven = Math.Abs(Math.Sin((Streng.Rotatie * Math.PI / 180)) * 1.5)
+                Streng.ExtraXBoven = Math.Abs(Math.Sin(((90 - Streng.Rotatie) * Math.PI / 180)) * 1.5)
+                Streng.ExtraXOnder = Math.Abs(Math.Sin((Streng.Rotatie * Math.PI / 180)) * 0.25 * Streng.OnderLijnHoogte)
+                Streng.ExtraYOnder = Math.Abs(Math.Sin(((90 - Streng.Rotatie) * Math.PI / 180)) * (0.25 * Streng.OnderLijnHoogte))
                 PutKwadranten.Add(Streng.Put1 & "_4")
                 PutKwadranten.Add(Streng.Put2 & "_2")
         End Select
@@ -323,15 +323,15 @@ Public Class clsRioscoop
                         ' toward the middle: Bob1 grows away from the start and Bob2 grows back
                         ' from the end.
                         RD.VoegTekstToe(Streng.Bob1Laag, Streng.Bob1,
-                                        Val(Streng.X1) + Val(Streng.ExtraXBoven),
-                                        Val(Streng.Y1) + Val(Streng.ExtraYBoven),
+                                        Streng.X1 + Streng.ExtraXBoven,
+                                        Streng.Y1 + Streng.ExtraYBoven,
                                         Streng.Bob1Hoogte, Streng.Rotatie,
                                         HorizontalJustification.left, VerticalJustification.bottom, Streng.Bob1Kleur)
                     End If
                     If Trim(Streng.Bob2) <> "" Then
                         RD.VoegTekstToe(Streng.Bob2Laag, Streng.Bob2,
-                                        Val(Streng.X2) - Val(Streng.ExtraXBoven),
-                                        Val(Streng.Y2) - Val(Streng.ExtraYBoven),
+                                        Streng.X2 - Streng.ExtraXBoven,
+                                        Streng.Y2 - Streng.ExtraYBoven,
                                         Streng.Bob2Hoogte, Streng.Rotatie,
                                         HorizontalJustification.right, VerticalJustification.bottom, Streng.Bob2Kleur)
                     End If
@@ -340,8 +340,8 @@ Public Class clsRioscoop
                         ' changes sign with the quadrant, which keeps the step perpendicular to
                         ' the pipe.
                         RD.VoegTekstToe(Streng.OnderLijnLaag, Streng.OnderLijn,
-                                        Val(Streng.MiddenX) + Val(Streng.ExtraXOnder),
-                                        Val(Streng.MiddenY) - Val(Streng.ExtraYOnder),
+                                        Streng.MiddenX + Streng.ExtraXOnder,
+                                        Streng.MiddenY - Streng.ExtraYOnder,
                                         Streng.OnderLijnHoogte, Streng.Rotatie,
                                         HorizontalJustification.center, VerticalJustification.top, Streng.OnderLijnKleur)
                     End If
@@ -349,22 +349,22 @@ Public Class clsRioscoop
                 Case 2
                     If Trim(Streng.Bob1) <> "" Then
                         RD.VoegTekstToe(Streng.Bob1Laag, Streng.Bob1,
-                                        Val(Streng.X1) - Val(Streng.ExtraXBoven),
-                                        Val(Streng.Y1) + Val(Streng.ExtraYBoven),
+                                        Streng.X1 - Streng.ExtraXBoven,
+                                        Streng.Y1 + Streng.ExtraYBoven,
                                         Streng.Bob1Hoogte, Streng.Rotatie,
                                         HorizontalJustification.right, VerticalJustification.bottom, Streng.Bob1Kleur)
                     End If
                     If Trim(Streng.Bob2) <> "" Then
                         RD.VoegTekstToe(Streng.Bob2Laag, Streng.Bob2,
-                                        Val(Streng.X2) + Val(Streng.ExtraXBoven),
-                                        Val(Streng.Y2) - Val(Streng.ExtraYBoven),
+                                        Streng.X2 + Streng.ExtraXBoven,
+                                        Streng.Y2 - Streng.ExtraYBoven,
                                         Streng.Bob2Hoogte, Streng.Rotatie,
                                         HorizontalJustification.left, VerticalJustification.bottom, Streng.Bob2Kleur)
                     End If
                     If Trim(Streng.OnderLijn) <> "" Then
                         RD.VoegTekstToe(Streng.OnderLijnLaag, Streng.OnderLijn,
-                                        Val(Streng.MiddenX) - Val(Streng.ExtraXOnder),
-                                        Val(Streng.MiddenY) - Val(Streng.ExtraYOnder),
+                                        Streng.MiddenX - Streng.ExtraXOnder,
+                                        Streng.MiddenY - Streng.ExtraYOnder,
                                         Streng.OnderLijnHoogte, Streng.Rotatie,
                                         HorizontalJustification.center, VerticalJustification.top, Streng.OnderLijnKleur)
                     End If
@@ -372,44 +372,44 @@ Public Class clsRioscoop
                 Case 3
                     If Trim(Streng.Bob1) <> "" Then
                         RD.VoegTekstToe(Streng.Bob1Laag, Streng.Bob1,
-                                        Val(Streng.X1) - Val(Streng.ExtraXBoven),
-                                        Val(Streng.Y1) - Val(Streng.ExtraYBoven),
+                                        Streng.X1 - Streng.ExtraXBoven,
+                                        Streng.Y1 - Streng.ExtraYBoven,
                                         Streng.Bob1Hoogte, Streng.Rotatie,
                                         HorizontalJustification.right, VerticalJustification.bottom, Streng.Bob1Kleur)
                     End If
                     If Trim(Streng.Bob2) <> "" Then
                         RD.VoegTekstToe(Streng.Bob2Laag, Streng.Bob2,
-                                        Val(Streng.X2) + Val(Streng.ExtraXBoven),
-                                        Val(Streng.Y2) + Val(Streng.ExtraYBoven),
+                                        Streng.X2 + Streng.ExtraXBoven,
+                                        Streng.Y2 + Streng.ExtraYBoven,
                                         Streng.Bob2Hoogte, Streng.Rotatie,
                                         HorizontalJustification.left, VerticalJustification.bottom, Streng.Bob2Kleur)
                     End If
                     If Trim(Streng.OnderLijn) <> "" Then
                         RD.VoegTekstToe(Streng.OnderLijnLaag, Streng.OnderLijn,
-                                        Val(Streng.MiddenX) + Val(Streng.ExtraXOnder),
-                                        Val(Streng.MiddenY) - Val(Streng.ExtraYOnder),
+                                        Streng.MiddenX + Streng.ExtraXOnder,
+                                        Streng.MiddenY - Streng.ExtraYOnder,
                                         Streng.OnderLijnHoogte, Streng.Rotatie,
                                         HorizontalJustification.center, VerticalJustification.top, Streng.OnderLijnKleur)
                     End If
                 Case 4
                     If Trim(Streng.Bob1) <> "" Then
                         RD.VoegTekstToe(Streng.Bob1Laag, Streng.Bob1,
-                                        Val(Streng.X1) + Val(Streng.ExtraXBoven),
-                                        Val(Streng.Y1) - Val(Streng.ExtraYBoven),
+                                        Streng.X1 + Streng.ExtraXBoven,
+                                        Streng.Y1 - Streng.ExtraYBoven,
                                         Streng.Bob1Hoogte, Streng.Rotatie,
                                         HorizontalJustification.left, VerticalJustification.bottom, Streng.Bob1Kleur)
                     End If
                     If Trim(Streng.Bob2) <> "" Then
                         RD.VoegTekstToe(Streng.Bob2Laag, Streng.Bob2,
-                                        Val(Streng.X2) - Val(Streng.ExtraXBoven),
-                                        Val(Streng.Y2) + Val(Streng.ExtraYBoven),
+                                        Streng.X2 - Streng.ExtraXBoven,
+                                        Streng.Y2 + Streng.ExtraYBoven,
                                         Streng.Bob2Hoogte, Streng.Rotatie,
                                         HorizontalJustification.right, VerticalJustification.bottom, Streng.Bob2Kleur)
                     End If
                     If Trim(Streng.OnderLijn) <> "" Then
                         RD.VoegTekstToe(Streng.OnderLijnLaag, Streng.OnderLijn,
-                                        Val(Streng.MiddenX) - Val(Streng.ExtraXOnder),
-                                        Val(Streng.MiddenY) - Val(Streng.ExtraYOnder),
+                                        Streng.MiddenX - Streng.ExtraXOnder,
+                                        Streng.MiddenY - Streng.ExtraYOnder,
                                         Streng.OnderLijnHoogte, Streng.Rotatie,
                                         HorizontalJustification.center, VerticalJustification.top, Streng.OnderLijnKleur)
                     End If
@@ -444,23 +444,23 @@ Public Class clsRioscoop
                     ' The label anchor sits two diameters out from the centre, diagonally into the
                     ' chosen quadrant. The justification makes the text grow away from the
                     ' manhole. At X 100 with Diameter 1 the anchor X is 102.
-                    IdxX = Val(Put.X) + Val(Put.Diameter) * 2
-                    IdxY = Val(Put.Y) + Val(Put.Diameter) * 2
+                    IdxX = Put.X + Val(Put.Diameter) * 2
+                    IdxY = Put.Y + Val(Put.Diameter) * 2
                     TxtPositieX = HorizontalJustification.left
                     TxtPositieY = VerticalJustification.bottom
                 Case 2
-                    IdxX = Val(Put.X) - Val(Put.Diameter) * 2
-                    IdxY = Val(Put.Y) + Val(Put.Diameter) * 2
+                    IdxX = Put.X - Val(Put.Diameter) * 2
+                    IdxY = Put.Y + Val(Put.Diameter) * 2
                     TxtPositieX = HorizontalJustification.right
                     TxtPositieY = VerticalJustification.bottom
                 Case 3
-                    IdxX = Val(Put.X) - Val(Put.Diameter) * 2
-                    IdxY = Val(Put.Y) - Val(Put.Diameter) * 2
+                    IdxX = Put.X - Val(Put.Diameter) * 2
+                    IdxY = Put.Y - Val(Put.Diameter) * 2
                     TxtPositieX = HorizontalJustification.right
                     TxtPositieY = VerticalJustification.top
                 Case 4
-                    IdxX = Val(Put.X) + Val(Put.Diameter) * 2
-                    IdxY = Val(Put.Y) - Val(Put.Diameter) * 2
+                    IdxX = Put.X + Val(Put.Diameter) * 2
+                    IdxY = Put.Y - Val(Put.Diameter) * 2
                     TxtPositieX = HorizontalJustification.left
                     TxtPositieY = VerticalJustification.top
             End Select
