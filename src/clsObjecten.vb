@@ -429,8 +429,7 @@ Public Class clsObjecten
             SW.WriteLine("20") : SW.WriteLine((myHatch.Y - straal).ToString.Replace(myDecimal, "."))
             SW.WriteLine("30") : SW.WriteLine("0")
             SW.WriteLine("11") : SW.WriteLine((myHatch.X).ToString.Replace(myDecimal, "."))
-            ' The lower half-diameter is computed through Val here, unlike in the other corners.
-            SW.WriteLine("21") : SW.WriteLine((myHatch.Y - Val(myHatch.Diameter) * 0.5).ToString.Replace(myDecimal, "."))
+            SW.WriteLine("21") : SW.WriteLine((myHatch.Y - (myHatch.Diameter * 0.5)).ToString.Replace(myDecimal, "."))
             SW.WriteLine("31") : SW.WriteLine("0")
             SW.WriteLine("12") : SW.WriteLine((myHatch.X - straal).ToString.Replace(myDecimal, "."))
             SW.WriteLine("22") : SW.WriteLine((myHatch.Y - straal).ToString.Replace(myDecimal, "."))
