@@ -545,19 +545,19 @@ Public Class clsObjecten
     Public Sub VoegBlockAttributeToe(ByVal Bloknaam As String, ByVal Naam As String, ByVal Laag As String, ByVal X As Double, ByVal Y As Double, _
                                      ByVal Hoogte As Double, ByVal Rotatie As Double, ByVal HorizontaleUitlijning As HorizontalJustification, _
                                      ByVal VerticaleUitlijning As VerticalJustification, ByVal Kleur As Integer)
-        Dim Attribute2 As New myAttribute
-        Attribute2.myBloknaam = Bloknaam
-        Attribute2.myNaam = Naam
-        Attribute2.Laag = Laag
-        Attribute2.x = X
-        Attribute2.y = Y
-        Attribute2.Rotatie = Rotatie
-        Attribute2.Hoogte = Hoogte
-        Attribute2.HorizontaleUitlijning = HorizontaleUitlijning
-        Attribute2.VerticaleUitlijning = VerticaleUitlijning
-        Attribute2.Kleur = Kleur
+        Dim Attribuut As New myAttribute
+        Attribuut.myBloknaam = Bloknaam
+        Attribuut.myNaam = Naam
+        Attribuut.Laag = Laag
+        Attribuut.x = X
+        Attribuut.y = Y
+        Attribuut.Rotatie = Rotatie
+        Attribuut.Hoogte = Hoogte
+        Attribuut.HorizontaleUitlijning = HorizontaleUitlijning
+        Attribuut.VerticaleUitlijning = VerticaleUitlijning
+        Attribuut.Kleur = Kleur
 
-        Me._BlockAttributes.Add(Attribute2)
+        Me._BlockAttributes.Add(Attribuut)
     End Sub
     ''' <summary>
     ''' Only the block list is cleared. Stored contents and attributes stay and still apply to any
@@ -628,16 +628,16 @@ Public Class clsObjecten
                 ' GetType needs a non-Nothing object, so a Nothing passed to
                 ' VoegObjectenAanBlockToe throws here. The Is comparison matches exact types only.
                 ' Subclasses, clsInsert and any other type are skipped without output.
-                Dim TypeName As Type = myOBJECT.myObject.GetType()
-                If (TypeName Is GetType(clsLijn)) Then
+                Dim Soort As Type = myOBJECT.myObject.GetType()
+                If (Soort Is GetType(clsLijn)) Then
                     Me.VerwerkLijn(SW, DirectCast(myOBJECT.myObject, clsLijn))
-                ElseIf (TypeName Is GetType(clsCirkel)) Then
+                ElseIf (Soort Is GetType(clsCirkel)) Then
                     Me.VerwerkCirkel(SW, DirectCast(myOBJECT.myObject, clsCirkel))
-                ElseIf (TypeName Is GetType(clsTekst)) Then
+                ElseIf (Soort Is GetType(clsTekst)) Then
                     Me.VerwerkTekst(SW, DirectCast(myOBJECT.myObject, clsTekst))
-                ElseIf (TypeName Is GetType(clsSolid)) Then
+                ElseIf (Soort Is GetType(clsSolid)) Then
                     Me.VerwerkSolid(SW, DirectCast(myOBJECT.myObject, clsSolid))
-                ElseIf (TypeName Is GetType(clsHatch)) Then
+                ElseIf (Soort Is GetType(clsHatch)) Then
                     Me.VerwerkHatch(SW, DirectCast(myOBJECT.myObject, clsHatch))
                 End If
             End If
