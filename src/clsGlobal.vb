@@ -3,7 +3,7 @@ Public Class clsGlobal
     ''' Declaration order sets the values 0 upward that DXF uses as justification codes.
     ''' </summary>
     Public Enum HorizontalJustification
-        'Declaring a list of constants, in the used for DXF files.
+        'Declaring a list of constants, in the order used for DXF files.
         left
         center
         right
