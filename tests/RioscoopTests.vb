@@ -102,7 +102,7 @@ Public Class RioscoopTests
         Dim Entiteiten = Teken(Rioscoop)
 
         Dim Bob1 = TekstOp(Entiteiten, "Bob1")
-        Assert.Equal(RotatieTeken, Math.Sign(CDbl(Val(Bob1("50")))))
+        Assert.Equal(RotatieTeken, Math.Sign(Val(Bob1("50"))))
         Assert.Equal(Math.Sign(DX), Math.Sign(Val(Bob1("10")) - 50))
         Assert.Equal(Math.Sign(DY), Math.Sign(Val(Bob1("20")) - 50))
         Dim Bob2 = TekstOp(Entiteiten, "Bob2")
